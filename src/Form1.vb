@@ -445,12 +445,8 @@ Public Class Form1
         ' The starting score of -50 is below anything a valid move can score. The first legal
         ' neighbour therefore always replaces it.
         Dim maxFirstMove() As Integer = {0, 0, -50}
-        ' max1 and max2 are never reset inside the j loop. Values found under one first move carry
-        ' over into the scoring of the ones after it.
         Dim max1, max2, j, k, lvl2j As Integer
 
-        max1 = 0
-        max2 = 0
         j = 0
         k = 0
         lvl2j = 0
@@ -459,6 +455,9 @@ Public Class Form1
         ' sine of j * 1.57, so the rough value of pi still gives exact unit steps. The steps are
         ' j=0 (+1,0), j=1 (0,+1), j=2 (-1,0) and j=3 (0,-1).
         For j = 0 To 3
+            ' Each first move is scored on its own replies and follow-ups.
+            max1 = 0
+            max2 = 0
             'Loop through the four possible ways you can get broken up.
             'Note that nothing needs to be split up since you are going to one side directly, or going up by one and then to the side directly.
             '3 cases.  You don't split, you go up once and then split to either side, or you go up, then up, then split left or right. 
@@ -482,18 +481,16 @@ Public Class Form1
                     secondMove(0) = CInt((1 * Math.Cos(k / 2 * 3.14)) + tempint(0))
                     secondMove(1) = CInt((1 * Math.Sin(k / 2 * 3.14)) + tempint(1))
 
-                    ' A second step that shares a row or column with the marker is skipped, not
-                    ' just a step back onto it.
-                    If Me.validatePosition(tempint(0), tempint(1), secondMove(0), secondMove(1)) = True And Not (secondMove(0) = Me.currentPosition(0) Or secondMove(1) = Me.currentPosition(1)) Then
+                    ' A second step back onto the marker is skipped.
+                    If Me.validatePosition(tempint(0), tempint(1), secondMove(0), secondMove(1)) = True And Not (secondMove(0) = Me.currentPosition(0) And secondMove(1) = Me.currentPosition(1)) Then
                         'Calculate the best move for the second level.  This is the ultimate destination.
                         For lvl2j = 0 To 3
 
                             thirdMove(0) = CInt((1 * Math.Cos(lvl2j / 2 * 3.14)) + secondMove(0))
                             thirdMove(1) = CInt((1 * Math.Sin(lvl2j / 2 * 3.14)) + secondMove(1))
 
-                            ' Likewise, a third step that shares a row or column with the first
-                            ' step is skipped.
-                            If Me.validatePosition(secondMove(0), secondMove(1), thirdMove(0), thirdMove(1)) = True And Not (tempint(0) = thirdMove(0) Or tempint(1) = thirdMove(1)) Then
+                            ' Likewise, a third step back onto the first step is skipped.
+                            If Me.validatePosition(secondMove(0), secondMove(1), thirdMove(0), thirdMove(1)) = True And Not (tempint(0) = thirdMove(0) And tempint(1) = thirdMove(1)) Then
 
                                 'This is the best move.  Now find the point value.
                                 'Store value in the match
