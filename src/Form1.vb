@@ -92,6 +92,8 @@ Public Class Form1
 
         'Clear the listbox first.
         lstGameText.Items.Clear()
+        'A new board can leave the first side with no numbered square next to the marker.
+        checkGameOver()
 
         If Me.gameOver = False Then
             Call bindGrid()

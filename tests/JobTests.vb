@@ -97,6 +97,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ZeroPlayersEndAtOnceWhenNoSquareNextToTheMarkerShowsANumber()
+        Dim board = CType(GetType(Form1).GetField("currentNumberLayout", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), Integer(,))
+        For Each neighbour In NumberedNeighbours(Marker())
+            board(neighbour(0), neighbour(1)) = 0
+        Next
+        Click("btn0player")
+
+        Assert.Equal("There are no more possible moves.", Lines()(0))
+        Assert.Equal({0, 0}, {Score(1), Score(2)})
+    End Sub
+
+    <Fact>
     Public Sub OnePlayerMoveIsAnsweredByTheComputer()
         Click("btn1player")
         Dim target = NextMove()
