@@ -397,7 +397,6 @@ Public Class Form1
             Else
                 Me.BoardBox.Controls.Item(i).ForeColor = Color.Black
             End If
-            Dim number As Integer = CInt(Me.BoardBox.Controls.Item(i).Text)
         Next i
     End Sub
 
