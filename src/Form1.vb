@@ -168,17 +168,13 @@ Public Class Form1
     End Sub
     Private Sub movePiece()
 
-        Dim movePosition(1) As Integer
         'Add points for the player, depending on who's turn it is.
-        movePosition(0) = intendedPosition(0)
-        movePosition(1) = intendedPosition(1)
-
         If (Me.firstPlayerTurn) Then
             ' Points are added before the square is overwritten with -1. Reversing these steps
             ' would score -1.
-            Me.playerOneScore = Me.playerOneScore + Me.currentNumberLayout(movePosition(0), movePosition(1))
+            Me.playerOneScore = Me.playerOneScore + Me.currentNumberLayout(intendedPosition(0), intendedPosition(1))
         Else
-            Me.playerTwoScore = Me.playerTwoScore + Me.currentNumberLayout(movePosition(0), movePosition(1))
+            Me.playerTwoScore = Me.playerTwoScore + Me.currentNumberLayout(intendedPosition(0), intendedPosition(1))
         End If
 
 
