@@ -269,7 +269,7 @@ Public Class Form1
         For i = 0 To FIELD_SIZE
 
             'Fill all squares with numbers.
-            Me.currentNumberLayout(CInt(Math.Floor(i / 9)), i Mod 9) = rnd.Next(0, 10)
+            Me.currentNumberLayout(i \ 9, i Mod 9) = rnd.Next(0, 10)
 
         Next i
 
@@ -399,7 +399,7 @@ Public Class Form1
     Private Sub button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn1G.Click, btn1H.Click, btn1I.Click, Btn1F.Click, btn1E.Click, btn1D.Click, btn1C.Click, btn1B.Click, btn1A.Click, btn2I.Click, btn2H.Click, btn2D.Click, btn2C.Click, btn2B.Click, btn2A.Click, btn2G.Click, btn2F.Click, btn2E.Click, btn3I.Click, btn3H.Click, btn3G.Click, btn3E.Click, btn4G.Click, btn4F.Click, btn4E.Click, btn4D.Click, btn4C.Click, btn4B.Click, btn4A.Click, btn4I.Click, btn4H.Click, btn5I.Click, btn5H.Click, btn5G.Click, btn5F.Click, btn5E.Click, btn5D.Click, btn5C.Click, btn5B.Click, btn5A.Click, btn6I.Click, btn6H.Click, btn6G.Click, btn6F.Click, btn6E.Click, btn6D.Click, btn6C.Click, btn6B.Click, btn6A.Click, btn7I.Click, btn7H.Click, btn7G.Click, btn7F.Click, btn7E.Click, btn7D.Click, btn7C.Click, btn7B.Click, btn7A.Click, btn8I.Click, btn8H.Click, btn8G.Click, btn8F.Click, btn8E.Click, btn8D.Click, btn8C.Click, btn8B.Click, btn8A.Click, btn9I.Click, btn9H.Click, btn9G.Click, btn9F.Click, btn9E.Click, btn9D.Click, btn9C.Click, btn9B.Click, btn9A.Click, btn3A.Click, btn3B.Click, btn3C.Click, btn3D.Click, btn3F.Click
 
         'Take the position of the button clicked and compute the index.
-        intendedPosition(0) = CInt(Math.Floor(Me.BoardBox.Controls.IndexOf(sender) / 9))
+        intendedPosition(0) = Me.BoardBox.Controls.IndexOf(sender) \ 9
         intendedPosition(1) = Me.BoardBox.Controls.IndexOf(sender) Mod 9
         intendedPositionChange = True
         Call playGame()
