@@ -433,7 +433,7 @@ Public Class Form1
 
     'This is a new function, holding the variables i want.
     Private Sub calculateComputerMove(ByVal firstScore As Integer, ByVal secondScore As Integer)
-        Dim tempint() As Integer = {0, 0}
+        Dim firstMove() As Integer = {0, 0}
         Dim secondMove() As Integer = {0, 0}
         Dim thirdMove() As Integer = {0, 0}
         Dim tempmaxlv2(,) As Integer = {{-10, -10, -10}, {-10, -10, -10}, {-10, -10, -10}, {-10, -10, -10}}
@@ -458,16 +458,16 @@ Public Class Form1
             'Loop through the four possible ways you can get broken up.
             'Note that nothing needs to be split up since you are going to one side directly, or going up by one and then to the side directly.
             '3 cases.  You don't split, you go up once and then split to either side, or you go up, then up, then split left or right. 
-            tempint(0) = CInt((1 * Math.Cos(j / 2 * 3.14)) + Me.currentPosition(0))
-            tempint(1) = CInt((1 * Math.Sin(j / 2 * 3.14)) + Me.currentPosition(1))
+            firstMove(0) = CInt((1 * Math.Cos(j / 2 * 3.14)) + Me.currentPosition(0))
+            firstMove(1) = CInt((1 * Math.Sin(j / 2 * 3.14)) + Me.currentPosition(1))
 
             'Make sure that the move is allowed.  
-            If Me.validatePosition(Me.currentPosition(0), Me.currentPosition(1), tempint(0), tempint(1)) = True Then
+            If Me.validatePosition(Me.currentPosition(0), Me.currentPosition(1), firstMove(0), firstMove(1)) = True Then
                 'We are storing the move, not this leaf.  Store the total points here.
-                If maxFirstMove(2) < Me.currentNumberLayout(tempint(0), tempint(1)) Then
-                    maxFirstMove(0) = tempint(0)
-                    maxFirstMove(1) = tempint(1)
-                    maxFirstMove(2) = Me.currentNumberLayout(tempint(0), tempint(1))
+                If maxFirstMove(2) < Me.currentNumberLayout(firstMove(0), firstMove(1)) Then
+                    maxFirstMove(0) = firstMove(0)
+                    maxFirstMove(1) = firstMove(1)
+                    maxFirstMove(2) = Me.currentNumberLayout(firstMove(0), firstMove(1))
                 End If
 
                 'Note that you could get to the current player position, but never beyond.
@@ -475,11 +475,11 @@ Public Class Form1
                 'Calculate the second possible move
                 For k = 0 To 3
 
-                    secondMove(0) = CInt((1 * Math.Cos(k / 2 * 3.14)) + tempint(0))
-                    secondMove(1) = CInt((1 * Math.Sin(k / 2 * 3.14)) + tempint(1))
+                    secondMove(0) = CInt((1 * Math.Cos(k / 2 * 3.14)) + firstMove(0))
+                    secondMove(1) = CInt((1 * Math.Sin(k / 2 * 3.14)) + firstMove(1))
 
                     ' A second step back onto the marker is skipped.
-                    If Me.validatePosition(tempint(0), tempint(1), secondMove(0), secondMove(1)) = True And Not (secondMove(0) = Me.currentPosition(0) And secondMove(1) = Me.currentPosition(1)) Then
+                    If Me.validatePosition(firstMove(0), firstMove(1), secondMove(0), secondMove(1)) = True And Not (secondMove(0) = Me.currentPosition(0) And secondMove(1) = Me.currentPosition(1)) Then
                         'Calculate the best move for the second level.  This is the ultimate destination.
                         For lvl2j = 0 To 3
 
@@ -487,7 +487,7 @@ Public Class Form1
                             thirdMove(1) = CInt((1 * Math.Sin(lvl2j / 2 * 3.14)) + secondMove(1))
 
                             ' Likewise, a third step back onto the first step is skipped.
-                            If Me.validatePosition(secondMove(0), secondMove(1), thirdMove(0), thirdMove(1)) = True And Not (tempint(0) = thirdMove(0) And tempint(1) = thirdMove(1)) Then
+                            If Me.validatePosition(secondMove(0), secondMove(1), thirdMove(0), thirdMove(1)) = True And Not (firstMove(0) = thirdMove(0) And firstMove(1) = thirdMove(1)) Then
 
                                 'This is the best move.  Now find the point value.
                                 'Store value in the match
@@ -541,12 +541,12 @@ Public Class Form1
                 Next k
 
                 'Max of third level moves is stored
-                tempmaxlv2(j, 0) = tempint(0)
-                tempmaxlv2(j, 1) = tempint(1)
+                tempmaxlv2(j, 0) = firstMove(0)
+                tempmaxlv2(j, 1) = firstMove(1)
                 ' A first move scores its own square, minus the best square the opponent could
                 ' take next, plus the best square reachable after that. For example, 7 - 4 + 6 =
                 ' 9.
-                tempmaxlv2(j, 2) = Me.currentNumberLayout(tempint(0), tempint(1)) - max1 + max2
+                tempmaxlv2(j, 2) = Me.currentNumberLayout(firstMove(0), firstMove(1)) - max1 + max2
 
                 If maxFirstMove(2) < tempmaxlv2(j, 2) Then
                     'Replace "maxFirstMove" values only if this is the best temp max.
