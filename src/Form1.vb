@@ -237,7 +237,7 @@ Public Class Form1
 
     End Sub
 
-    Private Function validatePosition(ByVal firstPositionX As Integer, ByVal firstPositionY As Integer, ByVal secondPositionX As Integer, ByVal secondPositionY As Integer) As Object
+    Private Function validatePosition(ByVal firstPositionX As Integer, ByVal firstPositionY As Integer, ByVal secondPositionX As Integer, ByVal secondPositionY As Integer) As Boolean
 
         ' The bounds test comes first, so the array is only indexed inside the board.
         If secondPositionX >= Me.boardGameBounds(0, 0) And secondPositionX <= Me.boardGameBounds(1, 0) And secondPositionY >= Me.boardGameBounds(0, 1) And secondPositionY <= Me.boardGameBounds(1, 1) Then
